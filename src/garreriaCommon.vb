@@ -665,7 +665,7 @@ Module garreriaCommon
         Dim i As Integer
         Dim random As New System.Random()
         For i = 0 To size - 1
-            ch = Convert.ToChar(Convert.ToInt32(26.0 * random.NextDouble() + 65))
+            ch = Convert.ToChar(Convert.ToInt32(Int(26.0 * random.NextDouble()) + 65))
             builder.Append(ch)
         Next
         Return builder.ToString()
