@@ -79,11 +79,10 @@ Public Class CodeRequestTests
         Dim program = Process.Start("mono", """" & GetType(dorsaRia.frmCodeRequest).Assembly.Location & """")
         Try
             Dim win = XDoTool("search --sync --name ""Authentication TelvaVex""").Trim()
-            Dim geometry = XDoTool("getwindowgeometry --shell " & win)
-            Dim w = CInt(geometry.Split({"WIDTH="}, StringSplitOptions.None)(1).Split(ChrW(10))(0))
-            Dim h = CInt(geometry.Split({"HEIGHT="}, StringSplitOptions.None)(1).Split(ChrW(10))(0))
+            Dim geometry = XDoTool("getwindowgeometry --shell " & win).Split({ChrW(10)}, StringSplitOptions.RemoveEmptyEntries) _
+                .ToDictionary(Function(l) l.Split("="c)(0), Function(l) CInt(l.Split("="c)(1)))
             ' the Exit button's centre, scaled from the designed client size 456 x 223
-            XDoTool(String.Format("mousemove --window {0} {1} {2} click 1", win, 276 * w \ 456, 165 * h \ 223))
+            XDoTool(String.Format("mousemove --window {0} {1} {2} click 1", win, 276 * geometry("WIDTH") \ 456, 165 * geometry("HEIGHT") \ 223))
             Assert.True(program.WaitForExit(20000))
             Assert.Equal(0, program.ExitCode)
         Finally
