@@ -44,20 +44,22 @@ Module garreriaCommon
         SmtpMail = Trim("smtp.gmail.com")
         Try
             ' create e-mail object and fill in message
-            Dim mailMsg As New System.Net.Mail.MailMessage(EmailFrom, mTo, mSubject, mMsg)
-            If attachFile <> "" Then
-                If System.IO.File.Exists(attachFile) Then
-                    Dim data As New System.Net.Mail.Attachment(attachFile)
-                    mailMsg.Attachments.Add(data)
+            Using mailMsg As New System.Net.Mail.MailMessage(EmailFrom, mTo, mSubject, mMsg)
+                If attachFile <> "" Then
+                    If System.IO.File.Exists(attachFile) Then
+                        Dim data As New System.Net.Mail.Attachment(attachFile)
+                        mailMsg.Attachments.Add(data)
+                    End If
                 End If
-            End If
-            Dim smtpClient As New System.Net.Mail.SmtpClient(SmtpMail)
-            Dim nc As New System.Net.NetworkCredential("sender@mail.example", "<password>")
-            smtpClient.UseDefaultCredentials = False
-            smtpClient.Credentials = nc
-            smtpClient.EnableSsl = True
-            ' send e-mail object
-            smtpClient.Send(mailMsg)
+                Using smtpClient As New System.Net.Mail.SmtpClient(SmtpMail)
+                    Dim nc As New System.Net.NetworkCredential("sender@mail.example", "<password>")
+                    smtpClient.UseDefaultCredentials = False
+                    smtpClient.Credentials = nc
+                    smtpClient.EnableSsl = True
+                    ' send e-mail object
+                    smtpClient.Send(mailMsg)
+                End Using
+            End Using
         Catch ex As FormatException
             If boolVerbose Then MessageBox.Show("Error sending mail (format): " + ex.Message, ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
@@ -71,8 +73,8 @@ Module garreriaCommon
         Return True
     End Function
     Public Function sendGARRERIAWebText(ByVal boolVerbose As Boolean, ByVal mMsg As String, ByVal mSubject As String) As Boolean
-        sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100001@sms.example")
-        sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100002@sms.example")
+        sendGARRERIAWebText = sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100001@sms.example")
+        sendGARRERIAWebText = sendFTSWEBText1(boolVerbose, mMsg, mSubject, "5550100002@sms.example") And sendGARRERIAWebText
     End Function
     Public Function sendFTSWEBText1(ByVal boolVerbose As Boolean, ByVal mMsg As String, ByVal mSubject As String, ByVal mTo As String) As Boolean
         Dim EmailFrom As Object
@@ -128,6 +130,7 @@ Module garreriaCommon
             [cLng] = System.Math.Round(g.MeasureString(cmb.Items(x), cmb.Font).Width)
             If [cLng] > mxLng Then mxLng = [cLng]
         Next x
+        g.Dispose()
         cmb.Width = mxLng + 25
     End Sub
     'Longest common substring 
@@ -187,10 +190,10 @@ Module garreriaCommon
         End If
     End Sub
     Public Sub grdCopyAll(ByVal DataGridView1 As DataGridView)
+        DataGridView1.SelectAll()
         If DataGridView1.GetClipboardContent IsNot Nothing Then
             DataGridView1.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
             Clipboard.Clear()
-            DataGridView1.SelectAll()
             Clipboard.SetDataObject(DataGridView1.GetClipboardContent)
         End If
     End Sub
@@ -218,6 +221,7 @@ Module garreriaCommon
             wc.Dispose()
             Return s
         Catch ex As Exception
+            wc.Dispose()
             Return ""
         End Try
     End Function
@@ -334,7 +338,7 @@ Module garreriaCommon
         Dim secondsSince1970 As Integer = BitConverter.ToInt32(c_Buffer, i + c_LinkerTimestampOffset)
         Dim dt As New DateTime(1970, 1, 1, 0, 0, 0)
         dt = dt.AddSeconds(secondsSince1970)
-        dt = dt.AddHours(TimeZone.CurrentTimeZone.GetUtcOffset(dt).Hours)
+        dt = dt.Add(TimeZone.CurrentTimeZone.GetUtcOffset(dt))
         Return dt
     End Function
     Public Sub initializeDataGridView(ByVal DataGrid1 As DataGridView, ByVal boolRowHeaders As Boolean)
@@ -392,7 +396,7 @@ Module garreriaCommon
         iLeng = Len(zChr)
         iBang = InStr(zTxt, zChr)
         If iBang = 0 Then Return zTxt
-        If iBang = 1 Then Return ""
+        If iBang = 1 Then zTxt = Mid(zTxt, iLeng + 1) : Return ""
         StripToChar = Left(zTxt, iBang - 1)
         If iBang + iLeng - 1 >= Len(zTxt) Then
             zTxt = ""
@@ -678,20 +682,22 @@ Module garreriaCommon
         SmtpMail = Trim("smtp.gmail.com")
         Try
             ' create e-mail object and fill in message
-            Dim mailMsg As New System.Net.Mail.MailMessage(EmailFrom, mTo, mSubject, mMsg)
-            If attachFile <> "" Then
-                If System.IO.File.Exists(attachFile) Then
-                    Dim data As New System.Net.Mail.Attachment(attachFile)
-                    mailMsg.Attachments.Add(data)
+            Using mailMsg As New System.Net.Mail.MailMessage(EmailFrom, mTo, mSubject, mMsg)
+                If attachFile <> "" Then
+                    If System.IO.File.Exists(attachFile) Then
+                        Dim data As New System.Net.Mail.Attachment(attachFile)
+                        mailMsg.Attachments.Add(data)
+                    End If
                 End If
-            End If
-            Dim smtpClient As New System.Net.Mail.SmtpClient(SmtpMail)
-            Dim nc As New System.Net.NetworkCredential("sender@mail.example", "<password>")
-            smtpClient.UseDefaultCredentials = False
-            smtpClient.Credentials = nc
-            smtpClient.EnableSsl = True
-            ' send e-mail object
-            smtpClient.Send(mailMsg)
+                Using smtpClient As New System.Net.Mail.SmtpClient(SmtpMail)
+                    Dim nc As New System.Net.NetworkCredential("sender@mail.example", "<password>")
+                    smtpClient.UseDefaultCredentials = False
+                    smtpClient.Credentials = nc
+                    smtpClient.EnableSsl = True
+                    ' send e-mail object
+                    smtpClient.Send(mailMsg)
+                End Using
+            End Using
         Catch ex As FormatException
             MessageBox.Show("Error sending mail (format): " + ex.Message, ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False

@@ -109,4 +109,11 @@ Public Class CodeRequestTests
         list.Clear()
         Assert.Empty(list.values())
     End Sub
+
+    <Fact>
+    Public Sub StripToCharTakesAnEmptyFirstField()
+        Dim text = ",b"
+        Assert.Equal("", StripToChar(text, ","))
+        Assert.Equal("b", text)
+    End Sub
 End Class
