@@ -21,7 +21,7 @@ Public Class frmCodeRequest
     Private Sub frmCodeRequest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         setCode()
     End Sub
-    Private Sub TextBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtEmail1.MouseDown
+    Private Sub txtEmail1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtEmail1.MouseDown
         Clipboard.Clear()
     End Sub
 
