@@ -722,8 +722,7 @@ Module garreriaCommon
                 If strResult.Length > strResult.IndexOf(":") + 7 Then
                     strResult = strResult.Substring(strResult.IndexOf(":") + 1).Trim()
                     If strResult.Contains("<") Then strResult = strResult.Substring(0, strResult.IndexOf("<"))
-                    If strResult.Contains(".") Then
-                    Else
+                    If Not strResult.Contains(".") Then
                         strResult = ""
                     End If
                 Else
@@ -792,13 +791,9 @@ Module garreriaCommon
                                 Exit For
                             End If
                         Else
-
-
                             If IsNumeric(strPart(i)) Then
                                 If CInt(strPart(i)) < 0 Or CInt(strPart(i)) > 255 Then
                                     Exit For
-                                Else
-
                                 End If
                             Else
                                 Exit For
@@ -806,9 +801,7 @@ Module garreriaCommon
                         End If
                     Next
                     If i = 4 Then
-                        Do
-                            Return ipAddress
-                        Loop Until True
+                        Return ipAddress
                     End If
                 End If
             End If
