@@ -120,18 +120,18 @@ Module garreriaCommon
         Return ipProps.DomainName
     End Function
     Public Sub autoSizeComboBox(ByVal cmb As ComboBox)
-        Dim x As Integer, [cLng] As Integer, iLg As Integer, mxLng As Integer = 0
+        Dim x As Integer, itemWidth As Integer, iLg As Integer, maxWidth As Integer = 0
         Dim g As Graphics
         If cmb Is Nothing Then Exit Sub
         iLg = cmb.Items.Count
         If iLg = 0 Then Exit Sub
         g = cmb.CreateGraphics()
         For x = 0 To iLg - 1
-            [cLng] = System.Math.Round(g.MeasureString(cmb.Items(x), cmb.Font).Width)
-            If [cLng] > mxLng Then mxLng = [cLng]
+            itemWidth = System.Math.Round(g.MeasureString(cmb.Items(x), cmb.Font).Width)
+            If itemWidth > maxWidth Then maxWidth = itemWidth
         Next x
         g.Dispose()
-        cmb.Width = mxLng + 25
+        cmb.Width = maxWidth + 25
     End Sub
     'Longest common substring 
     Public Function LCS(ByVal str1 As String, ByVal str2 As String) As Single
@@ -329,7 +329,7 @@ Module garreriaCommon
 
         Try
             s = New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read)
-            s.Read(c_Buffer, 0, 2048)
+            s.Read(c_Buffer, 0, c_Buffer.Length)
         Finally
             If s IsNot Nothing Then s.Close()
         End Try
