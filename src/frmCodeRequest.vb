@@ -81,7 +81,6 @@ Public Class frmCodeRequest
     '          licensing institutions; does not create the email
     ' ###########################################################################################
     Private Sub requestCode()
-        Dim str As String
         Dim strCode As String
         Dim fields() As String
         Dim rows() As String
@@ -103,10 +102,10 @@ Public Class frmCodeRequest
 
         ' figure out where to download the file from
         strGARRERIAPath = "http://www.codeserver.example/"
-        Dim y As String = downloadTextFile(strGARRERIAPath & "public/modules/garreriaSystemManager/modpwd.txt", Nothing, Nothing)
-        If y.ToLower.Contains("error 404") Then
+        Dim strProbe As String = downloadTextFile(strGARRERIAPath & "public/modules/garreriaSystemManager/modpwd.txt", Nothing, Nothing)
+        If strProbe.ToLower.Contains("error 404") Then
             strGARRERIAPath = "http://www.backupserver.example/"
-        ElseIf y.ToLower.Contains("navigation to the webpage was canceled") Then
+        ElseIf strProbe.ToLower.Contains("navigation to the webpage was canceled") Then
             strGARRERIAPath = "http://www.backupserver.example/"
         Else
             strGARRERIAPath = "http://www.codeserver.example/"
@@ -129,8 +128,7 @@ Public Class frmCodeRequest
             i = fields.GetUpperBound(0)
             If i >= 3 Then
                 ' 0 is time stamp ,3 institution email
-                str = fields(3)
-                If emailMatchesInstitution(strEmail, str) Then
+                If emailMatchesInstitution(strEmail, fields(3)) Then
                     bFound = True
                     Exit For
                 End If
