@@ -396,7 +396,6 @@ Module garreriaCommon
         iLeng = Len(zChr)
         iBang = InStr(zTxt, zChr)
         If iBang = 0 Then Return zTxt
-        If iBang = 1 Then zTxt = Mid(zTxt, iLeng + 1) : Return ""
         StripToChar = Left(zTxt, iBang - 1)
         If iBang + iLeng - 1 >= Len(zTxt) Then
             zTxt = ""
